@@ -132,11 +132,11 @@ Module HamDungChung
                             If sDinhDangNgay.Substring(0, 1).ToUpper = "M" Then
                                 sValue = sValue.Replace("@TuNgay", mFunction.MDY(dTuNgay.ToString))
                                 sValue = sValue.Replace("@DenNgay", mFunction.MDY(dDenNgay.ToString))
-                                sValue = sValue.Replace("@NgayLap", mFunction.MDY(dDenNgay.ToString))
+                                sValue = sValue.Replace("@NgayLap", mFunction.MDY(dNgayLap.ToString))
                             Else
                                 sValue = sValue.Replace("@TuNgay", dTuNgay.ToString)
                                 sValue = sValue.Replace("@DenNgay", dDenNgay.ToString)
-                                sValue = sValue.Replace("@NgayLap", dDenNgay.ToString)
+                                sValue = sValue.Replace("@NgayLap", dNgayLap.ToString)
                             End If
                             wS.Range(sDienGiaiCell).Value = sValue
                         Case "VALUE"

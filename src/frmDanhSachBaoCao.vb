@@ -264,8 +264,8 @@ Public Class frmDanhSachBaoCao
                     Case "1", "3", "5", "7", "8", "10", "12"
                         dteChonDenNgay = mFunction.NgayThang("31/" & cboThang.Text & "/" & NamlamViec.ToString)
                     Case "2" ' Thang 2
-                        ' February gets 29 days whenever the year divides by 4.
-                        If NamlamViec Mod 4 = 0 Then
+                        ' February gets 29 days in a Gregorian leap year.
+                        If Date.IsLeapYear(NamlamViec) Then
                             dteChonDenNgay = mFunction.NgayThang("29/2/" & NamlamViec.ToString)
                         Else
                             dteChonDenNgay = mFunction.NgayThang("28/2/" & NamlamViec.ToString)
