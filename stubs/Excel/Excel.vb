@@ -140,8 +140,8 @@ Public Class Worksheet
         Console.WriteLine("Print preview: " & Workbook.Path & " [" & Sheet.SheetName & "]")
         For Each myRow As IRow In Sheet
             Dim sLine As String = ""
-            For Each myCell As ICell In myRow
-                sLine &= vbTab & myFormatter.FormatCellValue(myCell, myEvaluator)
+            For iColumn As Integer = 0 To myRow.LastCellNum - 1
+                sLine &= vbTab & myFormatter.FormatCellValue(myRow.GetCell(iColumn), myEvaluator)
             Next
             Console.WriteLine((myRow.RowNum + 1).ToString & sLine)
         Next
@@ -179,7 +179,7 @@ Public Class Range
     ''' <summary>
     ''' Nothing for an empty cell, a Double for a number, a String for text. Text that starts with
     ''' "=" is a formula, a leading apostrophe marks text, and other text that reads as a number
-    ''' becomes one, as in Excel.
+    ''' becomes one unless the cell's format is text (@), as in Excel.
     ''' </summary>
     Public Property Value2 As Object
         Get
@@ -207,7 +207,7 @@ Public Class Range
                 myCell.SetCellFormula(value.Substring(1))
             ElseIf value.StartsWith("'") Then
                 myCell.SetCellValue(CStr(value).Substring(1))
-            ElseIf Double.TryParse(value, dNumber) Then
+            ElseIf myCell.CellStyle.GetDataFormatString() <> "@" AndAlso Double.TryParse(value, dNumber) Then
                 myCell.SetCellValue(dNumber)
             Else
                 myCell.SetCellValue(CStr(value))
