@@ -138,7 +138,9 @@ Public Class Worksheet
         Dim myEvaluator As New HSSFFormulaEvaluator(Workbook.Book)
         Dim myFormatter As New DataFormatter()
         Console.WriteLine("Print preview: " & Workbook.Path & " [" & Sheet.SheetName & "]")
-        For Each myRow As IRow In Sheet
+        For iRow As Integer = Sheet.FirstRowNum To Sheet.LastRowNum
+            Dim myRow As IRow = Sheet.GetRow(iRow)
+            If myRow Is Nothing Then Continue For
             Dim sLine As String = ""
             For iColumn As Integer = 0 To myRow.LastCellNum - 1
                 sLine &= vbTab & myFormatter.FormatCellValue(myRow.GetCell(iColumn), myEvaluator)
