@@ -11,12 +11,8 @@ Public Class Application
     Public ReadOnly Workbooks As New Workbooks
 
     ''' <summary>Showing Excel names each open workbook's file on standard output.</summary>
-    Public Property Visible As Boolean
-        Get
-            Return mVisible
-        End Get
+    Public WriteOnly Property Visible As Boolean
         Set(ByVal value As Boolean)
-            mVisible = value
             If value Then
                 For Each myBook As Workbook In Workbooks.OpenBooks
                     Console.WriteLine("Excel: " & myBook.Path)
@@ -24,7 +20,6 @@ Public Class Application
             End If
         End Set
     End Property
-    Private mVisible As Boolean
 End Class
 
 Public Class Workbooks
