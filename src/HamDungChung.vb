@@ -84,9 +84,14 @@ Module HamDungChung
         File.Copy(sTemplateFile, sTempFile, True)
 
         Dim myBook As Excel.Workbook = wA.Workbooks.Open(sTempFile)
+        ' With no workbook there is no report: the error goes on to the caller, which shows it.
+        Dim myError As Exception = Err.GetException()
+        On Error GoTo 0
+        If myBook Is Nothing Then Throw myError
         Dim i As Integer
+        ' Sheets come in pairs: report sheet 2i-1, its definition sheet 2i.
         For i = 1 To myBook.Sheets.Count \ 2
-            XuatDuLieuExcelTheoSheet(myBook, i, dTuNgay, dDenNgay, dNgayLap, myKhachHang, blnChiXem)
+            XuatDuLieuExcelTheoSheet(myBook, 2 * i - 1, dTuNgay, dDenNgay, dNgayLap, myKhachHang, blnChiXem)
         Next
     End Sub
 
@@ -232,7 +237,8 @@ Module HamDungChung
 
             If blnChiXem Then
                 wS.PrintPreview(False)
-                wB.Close(False)
+                ' The workbook closes once no report and definition pair follows this one.
+                If iReportSheet + 3 > wB.Sheets.Count Then wB.Close(False)
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)

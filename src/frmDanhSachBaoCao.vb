@@ -317,9 +317,8 @@ Public Class frmDanhSachBaoCao
         With openFile
             .InitialDirectory = sThuMucBaoCao
             .Filter = "*.xls|*.xls"
-            .ShowDialog()
-            ' An empty FileName leaves the current template path unchanged.
-            If .FileName.Length > 0 Then
+            ' Cancel leaves the current template path unchanged.
+            If .ShowDialog() = DialogResult.OK Then
                 txtFileExcelMau.Text = .FileName
             End If
         End With

@@ -22,6 +22,19 @@ Module BaoCaoTests
         Dung(sOut.Contains("Từ ngày 01/01/2024 đến ngày 31/12/2024"), sOut)
         Dung(sOut.Contains("131" & vbTab & "20,000,000" & vbTab & "0"), sOut)
         Dung(sOut.Contains("Tổng cộng" & vbTab & vbTab & "328,000,000" & vbTab & "328,000,000"), sOut)
+        ' A template with two report and definition pairs: both reports are filled and previewed.
+        Dim myBook As NPOI.HSSF.UserModel.HSSFWorkbook
+        Using myFile As FileStream = File.OpenRead(f.txtFileExcelMau.Text)
+            myBook = New NPOI.HSSF.UserModel.HSSFWorkbook(myFile)
+        End Using
+        myBook.CloneSheet(0)
+        myBook.CloneSheet(1)
+        f.txtFileExcelMau.Text = Application.StartupPath & "\BC_HaiBaoCao.xls"
+        Using myFile As FileStream = File.Create(f.txtFileExcelMau.Text)
+            myBook.Write(myFile)
+        End Using
+        Bang("Hoàn tất !!!|", Chay(AddressOf f.btnIn.PerformClick, sOut))
+        Bang(3, sOut.Split({"Tổng cộng" & vbTab & vbTab & "328,000,000" & vbTab & "328,000,000"}, StringSplitOptions.None).Length)
     End Sub
 
     Public Sub LapNgay_DenToKhaiThue()

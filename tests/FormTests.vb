@@ -44,6 +44,16 @@ Module FormTests
         Next
     End Sub
 
+    Public Sub ChonFileMau_HuyGiuMauDangChon()
+        Dim f As frmDanhSachBaoCao = MoForm()
+        ' A template browsed to before; then another report is picked, and the dialog is cancelled.
+        f.openFile.FileName = Application.StartupPath & "\BaoCaoTaiChinh\BC_CDKT_Quy.xls"
+        f.lstBaoCaoTaiChinh.SelectedIndex = 4
+        Chay(AddressOf f.btnFileExcelMau.PerformClick, "")
+        Bang("*.xls|*.xls", f.openFile.Filter)
+        Bang(Application.StartupPath & "\BaoCaoTaiChinh\BC_KQKD_Nam.xls", f.txtFileExcelMau.Text)
+    End Sub
+
     Public Sub KyBaoCao_NamQuyThangTuThang()
         Dim f As frmDanhSachBaoCao = MoForm()
         f.radNam.Checked = True

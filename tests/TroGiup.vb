@@ -37,15 +37,17 @@ Module TroGiup
     End Function
 
     ''' <summary>
-    ''' Runs a job and closes each message box that it shows. Returns their texts, each followed by
-    ''' "|"; sOut gets what the job printed (Excel's stand-in prints there).
+    ''' Runs a job and closes each message box or dialog that it shows (a dialog so closed is
+    ''' cancelled). Returns the message boxes' texts, each followed by "|"; sOut gets what the job
+    ''' printed (Excel's stand-in prints there).
     ''' </summary>
     Function Chay(ByVal myJob As Action, ByRef sOut As String) As String
         Dim sMessages As String = ""
         Dim myTimer As New Timer With {.Interval = 100}
         AddHandler myTimer.Tick, Sub()
-                                     For Each myBox As Form In Application.OpenForms.Cast(Of Form).Where(Function(b) b.GetType().Name = "MessageBoxForm").ToArray()
-                                         sMessages &= CStr(myBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(myBox)) & "|"
+                                     For Each myBox As Form In Application.OpenForms.Cast(Of Form).Where(Function(b) b.Modal).ToArray()
+                                         Dim myText As FieldInfo = myBox.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                         If myText IsNot Nothing Then sMessages &= CStr(myText.GetValue(myBox)) & "|"
                                          myBox.Close()
                                      Next
                                  End Sub

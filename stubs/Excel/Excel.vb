@@ -49,9 +49,10 @@ Public Class Workbook
         Next
     End Sub
 
-    ''' <summary>1-based, as in Excel.</summary>
+    ''' <summary>1-based, as in Excel; a closed workbook's sheets can no longer be reached.</summary>
     Public ReadOnly Property Worksheets(ByVal iIndex As Integer) As Worksheet
         Get
+            If Not mWorkbooks.OpenBooks.Contains(Me) Then Throw New InvalidOperationException("The workbook is closed.")
             Return Sheets(iIndex - 1)
         End Get
     End Property
